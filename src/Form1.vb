@@ -124,7 +124,7 @@ Public Class Form1
             m_initFilePath = filePath
             m_strAppName = strAppName
 
-            If System.IO.Path.Exists(filePath) Then
+            If System.IO.File.Exists(filePath) Then
                 Dim strInit As String = ""
                 Try
                     strInit = System.IO.File.ReadAllText(filePath)
@@ -135,7 +135,7 @@ Public Class Form1
                     ' default.
                     Exit Sub
                 End Try
-                Dim arrayLogFile() As String = strInit.Split(vbCrLf)
+                Dim arrayLogFile() As String = strInit.Split({vbCrLf}, StringSplitOptions.None)
 
                 For Each curLine As String In arrayLogFile
                     Dim strName As String = ""
@@ -184,7 +184,7 @@ Public Class Form1
                 sw = New StreamWriter(m_initFilePath, False, System.Text.Encoding.UTF8)
 
                 For Each key In m_initInfo
-                    sw.WriteLine(key.Key & "=" & key.Value)
+                    sw.Write(key.Key & "=" & key.Value & vbCrLf)
                 Next
             Catch ex As Exception
                 MsgBox("iniファイル " & m_initFilePath & " の書き込みでエラーが発生しました: " & vbCrLf & ex.Message,
@@ -224,7 +224,7 @@ Public Class Form1
             Dim curMode As ConvMode = ConvMode.NotConvert
 
             ' A missing file leaves both lists empty, so LoadDictionaries turns conversion off.
-            If Not System.IO.Path.Exists(filePath) Then
+            If Not System.IO.File.Exists(filePath) Then
                 MsgBox("単複自動変換情報ファイル " & filePath & " が見つかりません。この機能なしでアプリを実行します。",
                        MsgBoxStyle.Exclamation, strAppName)
                 Exit Sub
@@ -241,7 +241,7 @@ Public Class Form1
             End Try
 
             Dim regexErrList As New List(Of String)
-            Dim arrayLogFile() As String = strDicFile.Split(vbCrLf)
+            Dim arrayLogFile() As String = strDicFile.Split({vbCrLf}, StringSplitOptions.None)
 
             For Each curLine As String In arrayLogFile
 
@@ -361,7 +361,7 @@ Public Class Form1
         ' set.
         initInfo = New InitFile(strInitPath, APP_NAME)
 
-        If Not System.IO.Path.Exists(strDicSetsPath) Then
+        If Not System.IO.Directory.Exists(strDicSetsPath) Then
             System.IO.Directory.CreateDirectory(strDicSetsPath)
         End If
 
@@ -442,7 +442,7 @@ Public Class Form1
         If curDicSetName <> "" Then
             ' Loading starts last, after every control is set, because LoadDictionaries disables
             ' the GUI until the worker ends.
-            If System.IO.Path.Exists(strDicSetsPath & curDicSetName & ExtOfDicSet) Then
+            If System.IO.File.Exists(strDicSetsPath & curDicSetName & ExtOfDicSet) Then
                 ' TermEntry の読み込み (ThreadPoolで実行)
                 LoadDictionaries(curDicSetName)
             Else

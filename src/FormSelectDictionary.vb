@@ -23,7 +23,7 @@ Public Class FormSelectDictionary
         cbDictionarySet.Items.Clear()
 
         ' ロード
-        For Each str In dicSets
+        For Each str As String In dicSets
             cbDictionarySet.Items.Add(IO.Path.GetFileNameWithoutExtension(str))
         Next
 
@@ -240,7 +240,7 @@ Public Class FormSelectDictionary
         ' nothing selected, the name is empty and the existence check fails.
         dsPath = Form1.strDicSetsPath & dsName & ".dicset"
 
-        If Path.Exists(dsPath) = False Then
+        If File.Exists(dsPath) = False Then
             MsgBox("辞書セットファイル " & dsPath & " は存在しません。",
                     MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "NorreTo")
             Exit Sub
