@@ -2170,6 +2170,8 @@ Public Class Form1
         Inherits ToolStripControlHost
         Sub New()
             MyBase.New(New Button())
+            ' Mono's ToolStripControlHost does not forward the hosted button's Click; .NET Framework does.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then AddHandler Control.Click, Sub(s, e) OnClick(e)
         End Sub
     End Class
 #End Region

@@ -1,4 +1,5 @@
 Imports System.Threading
+Imports NorreTo
 
 ' Settings and the data folder are process-wide, so the tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -7,6 +8,9 @@ Imports System.Threading
 ''' Runs a test body as the program's UI thread runs it, in a fresh data folder.
 ''' </summary>
 Module Ui
+    Private ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
+    Private UiThread As Thread
+
     ''' <summary>
     ''' A new XDG_CONFIG_HOME, so Form1_Load finds its data folder there. Returns the data folder.
     ''' </summary>
@@ -19,23 +23,35 @@ Module Ui
     End Function
 
     ''' <summary>
-    ''' Runs body on a new STA thread: the forms' default instances (My.Forms) belong to it.
+    ''' Runs body on the one STA thread that is the program's UI thread for every test (Mono posts
+    ''' worker results to the first thread that made a control). The forms' default instances
+    ''' (My.Forms) belong to it; the forms left open are disposed when body ends.
     ''' </summary>
     Sub OnUi(body As Action)
+        If UiThread Is Nothing Then
+            UiThread = New Thread(Sub()
+                                      For Each a As Action In Work.GetConsumingEnumerable()
+                                          a()
+                                      Next
+                                  End Sub) With {.IsBackground = True}
+            UiThread.SetApartmentState(ApartmentState.STA)
+            UiThread.Start()
+        End If
         Dim err As Exception = Nothing
-        Dim t As New Thread(Sub()
-                                Try
-                                    body()
-                                Catch ex As Exception
-                                    err = ex
-                                End Try
-                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                    f.Dispose()
-                                Next
-                            End Sub)
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
-        t.Join()
+        Dim done As New ManualResetEventSlim()
+        Work.Add(Sub()
+                     Try
+                         body()
+                     Catch ex As Exception
+                         err = ex
+                     Finally
+                         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                             f.Dispose()
+                         Next
+                         done.Set()
+                     End Try
+                 End Sub)
+        done.Wait()
         If err IsNot Nothing Then Throw New Exception(err.Message, err)
     End Sub
 
@@ -50,4 +66,47 @@ Module Ui
             Thread.Sleep(5)
         End While
     End Sub
+
+    ''' <summary>
+    ''' Writes a UTF-8 dictionary file of CRLF lines into the data folder and returns its path.
+    ''' </summary>
+    Function WriteDic(data As String, name As String, ParamArray lines() As String) As String
+        Dim file As String = Path.Combine(data, name)
+        IO.File.WriteAllText(file, String.Join(vbCrLf, lines) & vbCrLf)
+        Return file
+    End Function
+
+    ''' <summary>
+    ''' Makes a set "t" of the files the last one used, then shows Form1, which loads it at start.
+    ''' </summary>
+    Function StartWithSet(data As String, ParamArray files() As String) As Form1
+        Directory.CreateDirectory(Path.Combine(data, "DicSets"))
+        IO.File.WriteAllText(Path.Combine(data, "DicSets", "t.dicset"), String.Join(vbTab, files))
+        If Not IO.File.Exists(Path.Combine(data, "Plural.tab")) Then IO.File.WriteAllText(Path.Combine(data, "Plural.tab"), "")
+        IO.File.WriteAllText(Path.Combine(data, "NorreTo.ini"), "curDicSetName=t" & vbCrLf)
+        Dim f As Form1 = NorreTo.My.MyProject.Forms.Form1
+        f.Show()
+        WaitUntil(Function() Not f.btnStop.Enabled)
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' Searches as a press of Enter does, and returns the results text when the search ends.
+    ''' </summary>
+    Function Search(f As Form1, eng As String, Optional jpn As String = "") As String
+        f.cbEng.Text = eng
+        f.cbJpn.Text = jpn
+        f.btnFind.PerformClick()
+        WaitUntil(Function() Not f.btnStop.Enabled)
+        Return f.rtBox1.Text
+    End Function
+
+    ''' <summary>
+    ''' The English line of each printed hit, in printed order.
+    ''' </summary>
+    Function Hits(text As String) As String()
+        Dim lines() As String = text.Replace(vbCr, "").Split(vbLf)
+        Return Enumerable.Range(0, lines.Length - 1).Where(Function(i) lines(i).StartsWith("=== ")).
+            Select(Function(i) lines(i + 1)).ToArray()
+    End Function
 End Module
