@@ -82,7 +82,8 @@ Module Ui
     Function StartWithSet(data As String, ParamArray files() As String) As Form1
         Directory.CreateDirectory(Path.Combine(data, "DicSets"))
         IO.File.WriteAllText(Path.Combine(data, "DicSets", "t.dicset"), String.Join(vbTab, files))
-        If Not IO.File.Exists(Path.Combine(data, "Plural.tab")) Then IO.File.WriteAllText(Path.Combine(data, "Plural.tab"), "")
+        ' As the start script does, the program's own Plural.tab goes into the data folder.
+        If Not IO.File.Exists(Path.Combine(data, "Plural.tab")) Then IO.File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Plural.tab"), Path.Combine(data, "Plural.tab"))
         IO.File.WriteAllText(Path.Combine(data, "NorreTo.ini"), "curDicSetName=t" & vbCrLf)
         Dim f As Form1 = NorreTo.My.MyProject.Forms.Form1
         f.Show()
@@ -108,5 +109,35 @@ Module Ui
         Dim lines() As String = text.Replace(vbCr, "").Split(vbLf)
         Return Enumerable.Range(0, lines.Length - 1).Where(Function(i) lines(i).StartsWith("=== ")).
             Select(Function(i) lines(i + 1)).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Runs body and answers each message or input box that it opens, in order: an answer is the
+    ''' button's text ("Yes", "No", "OK", "Cancel"), after ":" the text typed into an input box
+    ''' first. Past the answers given, the first button is pressed. Returns the boxes' messages.
+    ''' </summary>
+    Function Answering(body As Action, ParamArray answers() As String) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim timer As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                For Each box As Form In Application.OpenForms.Cast(Of Form).ToList()
+                    If Not box.Modal OrElse box.GetType().Assembly IsNot GetType(Form).Assembly Then Continue For
+                    Dim field = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    shown.Add(If(field IsNot Nothing, CStr(field.GetValue(box)), box.Controls.OfType(Of Label).First().Text))
+                    Dim answer() As String = If(shown.Count <= answers.Length, answers(shown.Count - 1), "").Split({":"c}, 2)
+                    If answer.Length > 1 Then box.Controls.OfType(Of TextBox).First().Text = answer(1)
+                    Dim buttons = box.Controls.OfType(Of Button)
+                    Dim pressed As Button = If(buttons.FirstOrDefault(Function(b) b.Text = answer(0)), buttons.First())
+                    pressed.PerformClick()
+                Next
+            End Sub
+        timer.Start()
+        Try
+            body()
+        Finally
+            timer.Dispose()
+        End Try
+        Return shown
     End Function
 End Module
