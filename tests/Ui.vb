@@ -78,13 +78,14 @@ Module Ui
 
     ''' <summary>
     ''' Makes a set "t" of the files the last one used, then shows Form1, which loads it at start.
+    ''' With no files, Form1 starts with no set.
     ''' </summary>
     Function StartWithSet(data As String, ParamArray files() As String) As Form1
         Directory.CreateDirectory(Path.Combine(data, "DicSets"))
-        IO.File.WriteAllText(Path.Combine(data, "DicSets", "t.dicset"), String.Join(vbTab, files))
+        If files.Length > 0 Then IO.File.WriteAllText(Path.Combine(data, "DicSets", "t.dicset"), String.Join(vbTab, files))
+        If files.Length > 0 Then IO.File.WriteAllText(Path.Combine(data, "NorreTo.ini"), "curDicSetName=t" & vbCrLf)
         ' As the start script does, the program's own Plural.tab goes into the data folder.
         If Not IO.File.Exists(Path.Combine(data, "Plural.tab")) Then IO.File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Plural.tab"), Path.Combine(data, "Plural.tab"))
-        IO.File.WriteAllText(Path.Combine(data, "NorreTo.ini"), "curDicSetName=t" & vbCrLf)
         Dim f As Form1 = NorreTo.My.MyProject.Forms.Form1
         f.Show()
         WaitUntil(Function() Not f.btnStop.Enabled)
@@ -140,4 +141,25 @@ Module Ui
         End Try
         Return shown
     End Function
+
+    ''' <summary>
+    ''' Runs body and, once a form of type T shows (ShowDialog blocks body meanwhile), acts on it
+    ''' inside its modal loop.
+    ''' </summary>
+    Sub WhenShown(Of T As Form)(act As Action(Of T), body As Action)
+        Dim timer As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                Dim shownForm As T = Application.OpenForms.OfType(Of T).FirstOrDefault()
+                If shownForm Is Nothing OrElse Not shownForm.Visible Then Return
+                timer.Stop()
+                act(shownForm)
+            End Sub
+        timer.Start()
+        Try
+            body()
+        Finally
+            timer.Dispose()
+        End Try
+    End Sub
 End Module
