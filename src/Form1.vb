@@ -410,7 +410,7 @@ Public Class Form1
         Else
             bSortMatchRate = False
         End If
-        If initInfo.getValue("SortDict", "true").ToLower() = "true" Then
+        If initInfo.getValue("SortDict", "false").ToLower() = "true" Then
             bSortDict = True
         Else
             bSortDict = False

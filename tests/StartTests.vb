@@ -8,23 +8,21 @@ Public Class StartTests
                           "JpnContains=含まない" & vbCrLf)
         Dim history As String = "", regexOn As Boolean, wordNum As Decimal, maxFound As Decimal, contains As String = ""
         OnUi(Sub()
+                 ' What My.Application.Run does before its message loop, which Mono ends for good
+                 ' on this thread when it returns: the program's MyApplication names the main form.
                  Dim app = NorreTo.My.MyProject.Application
-                 Dim timer As New Timer With {.Interval = 200}
-                 AddHandler timer.Tick,
-                     Sub()
-                         Dim main As NorreTo.Form1 = CType(app.ApplicationContext.MainForm, NorreTo.Form1)
-                         If main Is Nothing OrElse Not main.Visible Then Return
-                         timer.Stop()
-                         history = String.Join("|", main.cbEng.Items.Cast(Of String))
-                         regexOn = main.ckUseRegex.Checked
-                         wordNum = main.nudWordNum.Value
-                         maxFound = main.nudMaxFound.Value
-                         contains = main.lblJpnContains.Text
-                         main.ckExactCase.Checked = True
-                         main.Close()
-                     End Sub
-                 timer.Start()
-                 app.Run(New String() {})
+                 Dim base As Type = GetType(ApplicationServices.WindowsFormsApplicationBase)
+                 Const hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                 base.GetMethod("OnCreateMainForm", hidden).Invoke(app, Nothing)
+                 Dim main As NorreTo.Form1 = CType(base.GetProperty("MainForm", hidden).GetValue(app), NorreTo.Form1)
+                 main.Show()
+                 history = String.Join("|", main.cbEng.Items.Cast(Of String))
+                 regexOn = main.ckUseRegex.Checked
+                 wordNum = main.nudWordNum.Value
+                 maxFound = main.nudMaxFound.Value
+                 contains = main.lblJpnContains.Text
+                 main.ckExactCase.Checked = True
+                 main.Close()
              End Sub)
         Assert.Equal("data set|term", history)
         Assert.True(regexOn)
