@@ -113,32 +113,38 @@ Module Ui
     End Function
 
     ''' <summary>
-    ''' Runs body and answers each message or input box that it opens, in order: an answer is the
-    ''' button's text ("Yes", "No", "OK", "Cancel"), after ":" the text typed into an input box
-    ''' first. Past the answers given, the first button is pressed. Returns the boxes' messages.
+    ''' Runs body while tick runs every 50 ms on this thread, inside any modal loop that body opens.
     ''' </summary>
-    Function Answering(body As Action, ParamArray answers() As String) As List(Of String)
-        Dim shown As New List(Of String)
+    Private Sub Ticking(tick As Action(Of Windows.Forms.Timer), body As Action)
         Dim timer As New Windows.Forms.Timer With {.Interval = 50}
-        AddHandler timer.Tick,
-            Sub()
-                For Each box As Form In Application.OpenForms.Cast(Of Form).ToList()
-                    If Not box.Modal OrElse box.GetType().Assembly IsNot GetType(Form).Assembly Then Continue For
-                    Dim field = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                    shown.Add(If(field IsNot Nothing, CStr(field.GetValue(box)), box.Controls.OfType(Of Label).First().Text))
-                    Dim answer() As String = If(shown.Count <= answers.Length, answers(shown.Count - 1), "").Split({":"c}, 2)
-                    If answer.Length > 1 Then box.Controls.OfType(Of TextBox).First().Text = answer(1)
-                    Dim buttons = box.Controls.OfType(Of Button)
-                    Dim pressed As Button = If(buttons.FirstOrDefault(Function(b) b.Text = answer(0)), buttons.First())
-                    pressed.PerformClick()
-                Next
-            End Sub
+        AddHandler timer.Tick, Sub() tick(timer)
         timer.Start()
         Try
             body()
         Finally
             timer.Dispose()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs body and answers each message or input box that it opens, in order: an answer is the
+    ''' button's text ("Yes", "No", "OK", "Cancel"), after ":" the text typed into an input box
+    ''' first. Past the answers given, the first button is pressed. Returns the boxes' messages.
+    ''' </summary>
+    Function Answering(body As Action, ParamArray answers() As String) As List(Of String)
+        Dim shown As New List(Of String)
+        Ticking(Sub(timer)
+                    For Each box As Form In Application.OpenForms.Cast(Of Form).ToList()
+                        If Not box.Modal OrElse box.GetType().Assembly IsNot GetType(Form).Assembly Then Continue For
+                        Dim field = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        shown.Add(If(field IsNot Nothing, CStr(field.GetValue(box)), box.Controls.OfType(Of Label).First().Text))
+                        Dim answer() As String = If(shown.Count <= answers.Length, answers(shown.Count - 1), "").Split({":"c}, 2)
+                        If answer.Length > 1 Then box.Controls.OfType(Of TextBox).First().Text = answer(1)
+                        Dim buttons = box.Controls.OfType(Of Button)
+                        Dim pressed As Button = If(buttons.FirstOrDefault(Function(b) b.Text = answer(0)), buttons.First())
+                        pressed.PerformClick()
+                    Next
+                End Sub, body)
         Return shown
     End Function
 
@@ -147,19 +153,11 @@ Module Ui
     ''' inside its modal loop.
     ''' </summary>
     Sub WhenShown(Of T As Form)(act As Action(Of T), body As Action)
-        Dim timer As New Windows.Forms.Timer With {.Interval = 50}
-        AddHandler timer.Tick,
-            Sub()
-                Dim shownForm As T = Application.OpenForms.OfType(Of T).FirstOrDefault()
-                If shownForm Is Nothing OrElse Not shownForm.Visible Then Return
-                timer.Stop()
-                act(shownForm)
-            End Sub
-        timer.Start()
-        Try
-            body()
-        Finally
-            timer.Dispose()
-        End Try
+        Ticking(Sub(timer)
+                    Dim shownForm As T = Application.OpenForms.OfType(Of T).FirstOrDefault()
+                    If shownForm Is Nothing OrElse Not shownForm.Visible Then Return
+                    timer.Stop()
+                    act(shownForm)
+                End Sub, body)
     End Sub
 End Module
