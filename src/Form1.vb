@@ -820,12 +820,6 @@ Public Class Form1
 
         ' arrayHitNum に保存した順に出力
         For i As Integer = 0 To foundNum - 1
-            ' ProgressPercentage carries the running hit number, not a percentage. The UI thread
-            ' writes the entry in ProgressChanged.
-            bgWorkerFindTerms.ReportProgress(i + 1, arrayTerms(arrayHitNum(i)))
-            ' With numOutPause = 10 this sleeps at i = 1, 11, 21 and so on. numOutPause must be at
-            ' least 2 for any pause to occur, and must not be 0.
-            If i Mod numOutPause = 1 Then Thread.Sleep(1)   'これがないと中止ボタンが効かない場合がある?
             If i >= maxFind Then
                 result.strResult = "最大検索数に到達"
                 result.foundNum = i
@@ -842,6 +836,12 @@ Public Class Form1
                     Exit Sub
                 End If
             End If
+            ' ProgressPercentage carries the running hit number, not a percentage. The UI thread
+            ' writes the entry in ProgressChanged.
+            bgWorkerFindTerms.ReportProgress(i + 1, arrayTerms(arrayHitNum(i)))
+            ' With numOutPause = 10 this sleeps at i = 1, 11, 21 and so on. numOutPause must be at
+            ' least 2 for any pause to occur, and must not be 0.
+            If i Mod numOutPause = 1 Then Thread.Sleep(1)   'これがないと中止ボタンが効かない場合がある?
         Next
 
         result.strResult = "完全検索"

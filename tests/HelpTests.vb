@@ -14,8 +14,8 @@ Public Class HelpTests
                  ' Form1_Load takes the program's folder from the entry program, which here is the test runner.
                  f.strExePath = Path.GetDirectoryName(GetType(Form1).Assembly.Location) & "\"
                  f.menuHelp.PerformClick()
+                 WaitUntil(Function() IO.File.Exists(record) AndAlso IO.File.ReadAllText(record) <> "")
              End Sub)
-        WaitUntil(Function() IO.File.Exists(record) AndAlso IO.File.ReadAllText(record) <> "")
         Dim chm As String = IO.File.ReadAllText(record)
         Assert.EndsWith("Help_NorreTo.chm", chm)
         Assert.Equal("ITSF", IO.File.ReadAllText(chm).Substring(0, 4))

@@ -87,7 +87,9 @@ Public Class SearchTests
         OnUi(Sub()
                  Dim f As Form1 = StartWithSet(data, WriteDic(data, "d.csv", lines))
                  f.nudMaxFound.Value = 100
-                 Assert.Contains("===== (最大検索数に到達) 見つかった数: 100", Search(f, "term"))
+                 Dim text As String = Search(f, "term")
+                 Assert.Contains("===== (最大検索数に到達) 見つかった数: 100", text)
+                 Assert.Equal(100, Hits(text).Length)
 
                  f.nudMaxFound.Value = 1000000
                  ' 中止 pressed while the first hits are printed.

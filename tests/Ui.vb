@@ -23,13 +23,20 @@ Module Ui
     End Function
 
     ''' <summary>
-    ''' Runs body on the one STA thread that is the program's UI thread for every test (Mono posts
-    ''' worker results to the first thread that made a control). The forms' default instances
-    ''' (My.Forms) belong to it; the forms left open are disposed when body ends.
+    ''' Runs body on the one STA thread that is the program's UI thread for every test, as Mono
+    ''' posts all worker results to one thread. The forms' default instances (My.Forms) belong to
+    ''' it; the forms left open are disposed when body ends.
     ''' </summary>
     Sub OnUi(body As Action)
         If UiThread Is Nothing Then
             UiThread = New Thread(Sub()
+                                      ' Mono carries every posted worker result through one window, made
+                                      ' by the thread that first makes a control, at times the runner's
+                                      ' main thread: make it on this thread.
+                                      Dim carrier As New Control
+                                      carrier.CreateControl()
+                                      GetType(WindowsFormsSynchronizationContext).GetField("invoke_control",
+                                          Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, carrier)
                                       For Each a As Action In Work.GetConsumingEnumerable()
                                           a()
                                       Next
