@@ -6,7 +6,6 @@ Public Class StartTests
                           "FindEng=data set" & vbTab & "term" & vbCrLf & "FindJpn=データ" & vbCrLf &
                           "UseRegex=True" & vbCrLf & "WordNum=3" & vbCrLf & "MaxFound=700" & vbCrLf &
                           "JpnContains=含まない" & vbCrLf)
-        Dim history As String = "", regexOn As Boolean, wordNum As Decimal, maxFound As Decimal, contains As String = ""
         OnUi(Sub()
                  ' What My.Application.Run does before its message loop, which Mono ends for good
                  ' on this thread when it returns: the program's MyApplication names the main form.
@@ -16,19 +15,14 @@ Public Class StartTests
                  base.GetMethod("OnCreateMainForm", hidden).Invoke(app, Nothing)
                  Dim main As NorreTo.Form1 = CType(base.GetProperty("MainForm", hidden).GetValue(app), NorreTo.Form1)
                  main.Show()
-                 history = String.Join("|", main.cbEng.Items.Cast(Of String))
-                 regexOn = main.ckUseRegex.Checked
-                 wordNum = main.nudWordNum.Value
-                 maxFound = main.nudMaxFound.Value
-                 contains = main.lblJpnContains.Text
+                 Assert.Equal("data set|term", String.Join("|", main.cbEng.Items.Cast(Of String)))
+                 Assert.True(main.ckUseRegex.Checked)
+                 Assert.Equal(3D, main.nudWordNum.Value)
+                 Assert.Equal(700D, main.nudMaxFound.Value)
+                 Assert.Equal("含まない", main.lblJpnContains.Text)
                  main.ckExactCase.Checked = True
                  main.Close()
              End Sub)
-        Assert.Equal("data set|term", history)
-        Assert.True(regexOn)
-        Assert.Equal(3D, wordNum)
-        Assert.Equal(700D, maxFound)
-        Assert.Equal("含まない", contains)
         Assert.True(Directory.Exists(Path.Combine(data, "DicSets")))
 
         ' The next start reads back what closing wrote, the new tick included.
