@@ -1266,7 +1266,7 @@ Public Class Form1
                        MsgBoxStyle.Exclamation, APP_NAME)
                 If findEng <> "" Then
                     cbEng.Text = findEng
-                    Clipboard.SetText(findEng)
+                    Clipboard.SetDataObject(findEng, True)
                 End If
                 Return False
             End Try
@@ -1870,11 +1870,11 @@ Public Class Form1
                 If findEng <> "" Then
                     ' Puts the normalised term on the clipboard, so the next Form1_Activated fills
                     ' in that text rather than the original copy.
-                    Clipboard.SetText(findEng)
+                    Clipboard.SetDataObject(findEng, True)
                 End If
             ElseIf rbGetToJpn.Checked Then
                 If findJpn <> "" Then
-                    Clipboard.SetText(findJpn)
+                    Clipboard.SetDataObject(findJpn, True)
                 End If
             End If
         End If
@@ -2110,7 +2110,7 @@ Public Class Form1
         Dim ts As String = rtBox1.SelectedText
 
         If ts <> "" Then
-            Clipboard.SetText(ts)
+            Clipboard.SetDataObject(ts, True)
         End If
     End Sub
 

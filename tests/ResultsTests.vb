@@ -77,11 +77,25 @@ Public Class ResultsTests
     Sub ActivatingTheWindowTakesInTheClipboard()
         WithResults(Sub(f)
                         f.ckGetFromClipboard.Checked = True
-                        f.rbGetToJpn.Checked = True
-                        Clipboard.SetText("データ" & vbCrLf & "セット")
-                        ' What the window system raises when the window comes to the front.
-                        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
-                        Assert.Equal("データ セット", f.cbJpn.Text)
+                        ' A click on 英語 reaches the radio button, not the check box's caption over it.
+                        CType(f.GetChildAtPoint(f.rbGetToEng.Location + New Drawing.Size(4, 8)), RadioButton).PerformClick()
+                        ' With capture on, a search puts its text on the clipboard from the program.
+                        Search(f, "data")
+                        ' Then another program owns the clipboard.
+                        Dim other As Process = Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -t UTF8_STRING -quiet") With {
+                            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardError = True})
+                        Try
+                            other.StandardInput.Write("database")
+                            other.StandardInput.Close()
+                            ' What the window system raises when the window comes to the front.
+                            WaitUntil(Function()
+                                          GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+                                          Return f.cbEng.Text = "database"
+                                      End Function, 10)
+                        Finally
+                            If Not other.HasExited Then other.Kill()
+                        End Try
+                        Assert.Equal({"database"}, Hits(Search(f, f.cbEng.Text)))
                     End Sub)
     End Sub
 End Class
