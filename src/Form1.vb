@@ -58,7 +58,7 @@ Public Class Form1
     Public curBgWorker As String = ""           '現在実行中のサブスレッドの名前 "": 未実行
     Public bNoConvInfo As Boolean = True        '単複自動変換情報テーブルが存在しない場合 True
     Public fontName As String = "Selif"
-    Public fontSize As Integer = 10
+    Public fontSize As Single = 10
     Public maxFind As Integer = 500         '最大検索数
     Public numOutPause As Integer = 10      '検索結果出力中一時停止する件数(メモリに負荷がかかるため)
     Public bSortMatchRate As Boolean
@@ -754,9 +754,9 @@ Public Class Form1
                             If bDoubleQuote Then strsInLine(numInLine) = rxDoubleDoubQuote.Replace(
                             strsInLine(numInLine), charQuote)
                             numInLine += 1
-                            nextPos = lastPos + 1
-                            bStrTerm = True
                         End If
+                        nextPos = lastPos + 1
+                        bStrTerm = True
                     End If
                     If bStrTerm Then Exit While
                     curMatch = rxDoubQuote.Match(text, nextPos + 1)
@@ -991,7 +991,9 @@ Public Class Form1
             ' A file counts as loaded once its text is read, even if it yields no entries.
             dicNum += 1
 
-            While strPtr < strDicFile.Length - 1
+            ' Blank lines at the end of the file hold no record, so reading stops before them.
+            Dim textEnd As Integer = strDicFile.TrimEnd(vbCr, vbLf).Length
+            While strPtr < textEnd
                 arrayLine = ReadOneLineFromDelimitedText(strDicFile, strPtr, strLineLen, delimChar)
 
                 Dim term As New TermEntry
@@ -1825,12 +1827,14 @@ Public Class Form1
         If numTermEntry = 0 Then
             MsgBox("辞書データが読み込まれていません。", MsgBoxStyle.Information, APP_NAME)
             setMainGuiEnabled()
+            bSkipChangeWordNum = False
             Exit Sub
         End If
 
         If cbEng.Text = "" And cbJpn.Text = "" Then
             MsgBox("検索語句が指定されていません。", MsgBoxStyle.Information, APP_NAME)
             setMainGuiEnabled()
+            bSkipChangeWordNum = False
             Exit Sub
         End If
 
@@ -1852,6 +1856,7 @@ Public Class Form1
         'Regex 作成
         If Not createFindRegex() Then
             setMainGuiEnabled()
+            bSkipChangeWordNum = False
             Exit Sub
         End If
 

@@ -96,7 +96,7 @@ Public Class FormSelectDictionary
 
         '--- 辞書セットを保存 ---
 
-        saveDicSetToFile(dsName)    ' ファイルに保存
+        If Not saveDicSetToFile(dsName) Then Exit Sub    ' ファイルに保存
         ' Adding to the sorted combo and selecting the item fires SelectedIndexChanged. The file
         ' was just written, so dirtySkip keeps that handler from asking to save it again.
         dirtySkip = True
@@ -136,7 +136,7 @@ Public Class FormSelectDictionary
     Private Sub btnNewDicSet_Click(sender As Object, e As EventArgs) Handles btnNewDicSet.Click
         Dim dsName As String  ' 新たに作成する辞書セット名称
 
-        dirtyCheckAndSave(cbDictionarySet.SelectedItem)
+        If dirtyCheckAndSave(cbDictionarySet.SelectedItem) = DialogResult.Cancel Then Exit Sub
 
         Dim nName As String = "新規辞書セット"
 
@@ -159,7 +159,7 @@ Public Class FormSelectDictionary
 
         ' The list is cleared before saving, so the new set's file holds no dictionaries.
         lboxDictionaries.Items.Clear()
-        saveDicSetToFile(dsName)  ' ファイルに保存
+        If Not saveDicSetToFile(dsName) Then Exit Sub  ' ファイルに保存
 
         ' The selection reloads the list from the file that was just written and sets
         ' prevSelectedDicSet, with the dirty prompt suppressed.
@@ -201,7 +201,7 @@ Public Class FormSelectDictionary
 
                 If dr = DialogResult.Yes Then
                     ' 「はい」 （上書き保存）
-                    saveDicSetToFile(dsName)
+                    If Not saveDicSetToFile(dsName) Then Exit Sub
                     dirtySkip = True
                     ' The name already exists in the combo, so only the selection changes, and the
                     ' list is reloaded from the file just saved.
@@ -220,7 +220,7 @@ Public Class FormSelectDictionary
 
                 End If
             Else
-                saveDicSetToFile(dsName)
+                If Not saveDicSetToFile(dsName) Then Exit Sub
                 dirtySkip = True
                 cbDictionarySet.Items.Add(dsName)
                 cbDictionarySet.SelectedItem = dsName
@@ -309,6 +309,8 @@ Public Class FormSelectDictionary
     ''' </summary>
     Private Sub cbDictionarySet_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbDictionarySet.SelectedIndexChanged
         Dim newSel As String = cbDictionarySet.Text  ' 新しく選択された辞書セット
+        ' Cancel below puts the old selection back; the list still holds its unsaved edits.
+        If dirtySkip AndAlso newSel = prevSelectedDicSet Then Exit Sub
 
         Dim tYN As DialogResult
 

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 Public Class FormSettings
     Private m_FontName As String
-    Private m_FontSize As Integer
+    Private m_FontSize As Single
     Private Sub FormSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         tboxWordSplit.Text = Form1.strRegexForWordSplit
         tboxExactConnect.Text = Form1.strExactMatchConnect
@@ -17,9 +17,7 @@ Public Class FormSettings
             rbSortDict.Checked = False
         End If
         m_FontName = Form1.fontName
-        ' The size is kept as a whole number; CInt rounds to even, so 10.5 becomes 10 and 11.5
-        ' becomes 12.
-        m_FontSize = CInt(Val(Form1.fontSize))
+        m_FontSize = CSng(Val(Form1.fontSize))
         tboxFontSample.Font = New Font(m_FontName, m_FontSize)
         ' The stored value must lie within the control's range of 1 to 100, since the Value setter
         ' rejects anything outside it.
@@ -42,7 +40,7 @@ Public Class FormSettings
         If result <> System.Windows.Forms.DialogResult.Cancel Then
             tboxFontSample.Font = typeface.Font
             m_FontName = typeface.Font.Name
-            m_FontSize = CInt(typeface.Font.Size)
+            m_FontSize = typeface.Font.Size
         End If
         typeface.Dispose()
     End Sub

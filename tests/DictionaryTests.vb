@@ -16,6 +16,8 @@ Public Class DictionaryTests
         Dim tsv As String = ShiftJisDic(data)
         OnUi(Sub()
                  Dim f As Form1 = StartWithSet(data)
+                 IO.File.WriteAllText(Path.Combine(data, "DicSets", "other.dicset"), csv)
+                 Dim kept As Integer
                  Dim shown = Answering(
                      Sub() WhenShown(Of FormSelectDictionary)(
                          Sub(d)
@@ -25,12 +27,19 @@ Public Class DictionaryTests
                              d.lboxDictionaries.SelectedIndex = 1
                              d.btnItemUp.PerformClick()
                              d.btnSaveDicSet.PerformClick()
+                             ' An unsaved removal stays when the save prompt for another set is cancelled.
+                             d.lboxDictionaries.SelectedIndex = 1
+                             d.btnRemoveOne.PerformClick()
+                             d.cbDictionarySet.SelectedItem = "other"
+                             kept = If(d.cbDictionarySet.Text = "mine", d.lboxDictionaries.Items.Count, -1)
                              d.btnApplyClose.PerformClick()
                          End Sub,
                          Sub() f.menuDicSelect.PerformClick()),
-                     "OK:mine")
+                     "OK:mine", "Cancel", "No")
                  WaitUntil(Function() Not f.btnStop.Enabled)
-                 Assert.Equal({"作成する辞書セットの名前を指定してください。"}, shown)
+                 Dim changed As String = "辞書セットの内容が変更されています。辞書セット 【mine】 を上書き保存しますか?"
+                 Assert.Equal({"作成する辞書セットの名前を指定してください。", changed, changed}, shown)
+                 Assert.Equal(1, kept)
                  Assert.Equal(csv & vbTab & tsv, IO.File.ReadAllText(Path.Combine(data, "DicSets", "mine.dicset")))
                  Assert.StartsWith("【mine】 辞書数: 2  項目数: 4", f.lblStatus.Text)
              End Sub)
@@ -39,11 +48,11 @@ Public Class DictionaryTests
     <Fact>
     Sub Utf8CsvAndShiftJisTsvLoadWithTheirEntries()
         Dim data As String = NewDataFolder()
-        Dim csv As String = WriteDic(data, "d.csv", "data set,データセット,統計", "", """a, ""b"""",c"",エー,x,y,z,extra")
+        Dim csv As String = WriteDic(data, "d.csv", "data set,データセット,統計", "", """a, ""b"""",c"",エー,x,y,z,extra", "p,q,r,s,t,""u")
         Dim tsv As String = ShiftJisDic(data)
         OnUi(Sub()
                  Dim f As Form1 = StartWithSet(data, csv, tsv)
-                 Assert.StartsWith("【t】 辞書数: 2  項目数: 4", f.lblStatus.Text)
+                 Assert.StartsWith("【t】 辞書数: 2  項目数: 5", f.lblStatus.Text)
                  Dim text As String = Search(f, "network")
                  Assert.Contains("ネットワーク {通信}", text)
                  text = Search(f, "a")

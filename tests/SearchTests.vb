@@ -54,6 +54,11 @@ Public Class SearchTests
                       f.ckSpecifyWordNum.Checked = True
                       f.nudWordNum.Value = 3
                       Assert.Equal("Data Set Name|sets of data", Sorted(Hits(Search(f, "data"))))
+                      ' After a refused search, a term picked from the history still sets the count.
+                      Assert.Equal({"検索語句が指定されていません。"}, Answering(Sub() Search(f, "")))
+                      f.cbEng.SelectedIndex = -1
+                      f.cbEng.SelectedIndex = 0
+                      Assert.Equal(1D, f.nudWordNum.Value)
                   End Sub)
     End Sub
 
