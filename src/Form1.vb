@@ -420,7 +420,7 @@ Public Class Form1
 
         fontName = initInfo.getValue("FontName", "メイリオ")
         fontSize = initInfo.getValue("FontSize", "10")
-        Dim curFont As Font = New Font(fontName, Val(fontSize))
+        Dim curFont As Font = New Font(fontName, fontSize)
         rtBox1.Font = curFont
 
         ' Form1_Closed stores "True" or "False". VB converts the string to Boolean here, and any
@@ -782,7 +782,7 @@ Public Class Form1
         Dim worker As BackgroundWorker = CType(sender, BackgroundWorker)
         curBgWorker = "用語検索"
 
-        maxFind = Val(nudMaxFound.Value)
+        maxFind = nudMaxFound.Value
 
         Dim result As New WorkerOutFindTerms
         Dim foundNum As Integer = 0
@@ -1064,7 +1064,7 @@ Public Class Form1
         ' cancel.
         Dim result As WorkerOutReadDic = e.Result
 
-        If result.termNum = "-1" Or result.termNum = -2 Then
+        If result.termNum = -1 Or result.termNum = -2 Then
             numTermEntry = 0
             numDics = 0
             MsgBox("辞書セットの読み取りでエラーがありました:" & vbCrLf &
@@ -1464,7 +1464,7 @@ Public Class Form1
             ' The word-count filter applies only when an English term is given.
             If ckSpecifyWordNum.Checked Then
                 ' 単語数を指定している場合
-                If term.wordNum <> Val(nudWordNum.Value) Then
+                If term.wordNum <> nudWordNum.Value Then
                     ' 単語数が異なる場合は false
                     Return False
                 End If
@@ -1810,7 +1810,7 @@ Public Class Form1
 
         startTime = Now
 
-        Dim curFont As Font = New Font(fontName, Val(fontSize))
+        Dim curFont As Font = New Font(fontName, fontSize)
         rtBox1.Font = curFont
 
         'テキスト検索用フォームは閉じる

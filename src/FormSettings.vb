@@ -17,11 +17,11 @@ Public Class FormSettings
             rbSortDict.Checked = False
         End If
         m_FontName = Form1.fontName
-        m_FontSize = CSng(Val(Form1.fontSize))
+        m_FontSize = Form1.fontSize
         tboxFontSample.Font = New Font(m_FontName, m_FontSize)
         ' The stored value must lie within the control's range of 1 to 100, since the Value setter
         ' rejects anything outside it.
-        nudOutPause.Value = CDec(Val(Form1.numOutPause))
+        nudOutPause.Value = Form1.numOutPause
     End Sub
 
     Private Sub btnFont_Click(sender As Object, e As EventArgs) Handles btnFont.Click
@@ -77,10 +77,10 @@ Public Class FormSettings
         Form1.numOutPause = CInt(nudOutPause.Value)
         Form1.fontName = m_FontName
         Form1.fontSize = m_FontSize
-        Form1.bSortMatchRate = CBool(rbSortMatchRate.Checked.ToString)
-        Form1.bSortDict = CBool(rbSortDict.Checked.ToString)
+        Form1.bSortMatchRate = rbSortMatchRate.Checked
+        Form1.bSortDict = rbSortDict.Checked
         ' The chosen font reaches the main window's text box only here, on apply.
-        Form1.rtBox1.Font = New Font(m_FontName, CSng(Val(m_FontSize)))
+        Form1.rtBox1.Font = New Font(m_FontName, m_FontSize)
 
         Me.Close()
         Dispose()
