@@ -936,8 +936,7 @@ Public Class Form1
         Dim errMsgs As New List(Of String)
 
         For i = 0 To dicFiles.Length - 1
-            Dim curLine As String = dicFiles(i)
-            Dim strFilePath As String = curLine
+            Dim strFilePath As String = dicFiles(i)
 
             If Not System.IO.File.Exists(strFilePath) Then
                 errMsgs.Add("◇ 辞書ファイル " & strFilePath & " が存在しません。")

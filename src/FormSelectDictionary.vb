@@ -48,8 +48,6 @@ Public Class FormSelectDictionary
         btnItemUp.Enabled = False
         btnItemDown.Enabled = False
 
-        dirtySkip = False
-
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
@@ -119,7 +117,6 @@ Public Class FormSelectDictionary
             ' InputBox returns "" both for Cancel and for an empty entry, and both abort.
             If nName = "" Then Return ("")
 
-            Dim lastName As String = nName
             Dim invalidChar As String = InvalidCharInFileName(nName)
             If invalidChar = "" Then Exit Do
 
@@ -127,7 +124,7 @@ Public Class FormSelectDictionary
             MsgBox("「" & nName & "」という名前には無効な文字「 " & invalidChar & " 」が含まれています。別の名前を指定してください。",
                    MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "NorreTo")
             ' The rejected name is offered again as the default, so the user can edit it.
-            newName = lastName
+            newName = nName
         Loop
 
         Return (nName)
@@ -197,8 +194,6 @@ Public Class FormSelectDictionary
                         MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation Or
                         MsgBoxStyle.YesNo, "NorreTo")
 
-                Dim newName As String = dsName
-
                 If dr = DialogResult.Yes Then
                     ' 「はい」 （上書き保存）
                     If Not saveDicSetToFile(dsName) Then Exit Sub
@@ -212,7 +207,7 @@ Public Class FormSelectDictionary
 
                 ElseIf dr = DialogResult.No Then
                     ' 「いいえ」 （別の名前で保存）
-                    nName = newName
+                    nName = dsName
                     Continue Do
 
                 Else
