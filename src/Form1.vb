@@ -135,17 +135,17 @@ Public Class Form1
                     ' default.
                     Exit Sub
                 End Try
-                Dim arrayLogFile() As String = strInit.Split({vbCrLf}, StringSplitOptions.None)
+                Dim arrayLines() As String = strInit.Split({vbCrLf}, StringSplitOptions.None)
 
-                For Each curLine As String In arrayLogFile
+                For Each curLine As String In arrayLines
                     Dim strName As String = ""
                     Dim strValue As String = ""
-                    Dim tabPos As Integer
+                    Dim eqPos As Integer
 
-                    tabPos = curLine.IndexOf("=")
-                    If tabPos >= 0 Then
-                        strName = curLine.Substring(0, tabPos).Trim()
-                        strValue = curLine.Substring(tabPos + 1).Trim()
+                    eqPos = curLine.IndexOf("=")
+                    If eqPos >= 0 Then
+                        strName = curLine.Substring(0, eqPos).Trim()
+                        strValue = curLine.Substring(eqPos + 1).Trim()
                         m_initInfo.Add(strName, strValue)
                     End If
                 Next
@@ -230,10 +230,10 @@ Public Class Form1
                 Exit Sub
             End If
 
-            Dim strDicFile As String = ""
+            Dim strConvFile As String = ""
 
             Try
-                strDicFile = System.IO.File.ReadAllText(filePath)
+                strConvFile = System.IO.File.ReadAllText(filePath)
             Catch ex As Exception
                 MsgBox("単複自動変換情報ファイル " & filePath & " の読み込みでエラーが発生しました: " & vbCrLf & ex.Message,
                        MsgBoxStyle.Exclamation, strAppName)
@@ -241,9 +241,9 @@ Public Class Form1
             End Try
 
             Dim regexErrList As New List(Of String)
-            Dim arrayLogFile() As String = strDicFile.Split({vbCrLf}, StringSplitOptions.None)
+            Dim arrayLines() As String = strConvFile.Split({vbCrLf}, StringSplitOptions.None)
 
-            For Each curLine As String In arrayLogFile
+            For Each curLine As String In arrayLines
 
                 If curLine.StartsWith("*") Then
                     '管理用の行は *** Not Convert *** で始まる
@@ -345,9 +345,9 @@ Public Class Form1
         strDicSetsPath = strDataPath & "DicSets\"
 
         APP_VER = My.Application.Info.Version.ToString
-        Dim kanma As Integer = APP_VER.LastIndexOf(".")
-        If kanma >= 0 Then
-            APP_VER = APP_VER.Substring(0, kanma)
+        Dim dotPos As Integer = APP_VER.LastIndexOf(".")
+        If dotPos >= 0 Then
+            APP_VER = APP_VER.Substring(0, dotPos)
         End If
         Me.Text = APP_NAME & " - Version " & APP_VER
 
@@ -1154,7 +1154,7 @@ Public Class Form1
         Dim firstSet2 As Byte = 0
         Dim secondSet2 As Byte = 0
         Dim thirdSet2 As Byte = 0
-        Dim countSJISExtension As Integer = 0
+        Dim countEucJp As Integer = 0
         Dim firstSet3 As Byte = 0
         Dim secondSet3 As Byte = 0
         Dim thirdSet3 As Byte = 0
@@ -1181,7 +1181,7 @@ Public Class Form1
             End If
         Next
 
-        ' 2)'/^[\x81-\x9F\xE0-\xFC][\x40-\x7E\x80-\xFC]$|^\xF0[\x40-\x7E\x80-\xA0]$|^\xFC[\x40-\x4B]$/'
+        ' 2)'/^[\xA1-\xFE][\xA1-\xFE]$|^\x8E[\xA1-\xDF]$|^\x8F[\xA1-\xFE][\xA1-\xFE]$/'  (EUC-JP)
         For s As Integer = 0 To byteCount - 2
             firstSet2 = bytes(s)
             secondSet2 = bytes(s + 1)
@@ -1190,7 +1190,7 @@ Public Class Form1
                (&HA1 <= firstSet2 AndAlso firstSet2 <= &HFE AndAlso &HA1 <= secondSet2 AndAlso secondSet2 <= &HFE) OrElse
                (firstSet2 = &H8E AndAlso &HA1 <= secondSet2 AndAlso secondSet2 <= &HDF)) Then
                 ' 2byteコード用
-                countSJISExtension += 2
+                countEucJp += 2
                 s += 1
             ElseIf (s < byteCount - 2) Then
                 ' 3byteコード用
@@ -1198,7 +1198,7 @@ Public Class Form1
                 If (firstSet2 = &H8F AndAlso
                     (&HA1 <= secondSet2 AndAlso secondSet2 <= &HFE) AndAlso
                     (&HA1 <= thirdSet2 AndAlso thirdSet2 <= &HFE)) Then
-                    countSJISExtension += 3
+                    countEucJp += 3
                     s += 2
                 End If
             End If
@@ -1228,7 +1228,7 @@ Public Class Form1
         ' Returns True only when the first score is strictly highest. Ties return False, including
         ' plain ASCII or empty input where all scores are 0, and the file is then read with the
         ' default encoding.
-        If (countSJISNormal > countSJISExtension AndAlso countSJISNormal > countUnicodeNormal) Then
+        If (countSJISNormal > countEucJp AndAlso countSJISNormal > countUnicodeNormal) Then
             Return True
         Else
             Return False

@@ -128,27 +128,27 @@ Public Class FormSearchText
         End If
         Dim curPos As Integer = Form1.rtBox1.SelectionStart  ' 選択位置（＝現在位置）
         Dim lastFound As Integer = foundPositions.Count - 1
-        Dim prev As Integer = -1
+        Dim nextFound As Integer = -1
         For i As Integer = 0 To lastFound
             ' The comparison is strict, so the current match, whose start equals the caret, is not
             ' chosen again.
             If (foundPositions(i).start > curPos) Then
                 ' それより大きい位置を探す
-                prev = i
+                nextFound = i
                 Exit For
             End If
         Next
-        If prev >= 0 Then
-            lblMessage.Text = (lastFound + 1).ToString("#,0") & " 個中 " & (prev + 1).ToString("#,0") & " 個目"
-            If (prev >= 1) Then
+        If nextFound >= 0 Then
+            lblMessage.Text = (lastFound + 1).ToString("#,0") & " 個中 " & (nextFound + 1).ToString("#,0") & " 個目"
+            If (nextFound >= 1) Then
                 ' When stepping down, the match before the new one was the current one, so it goes
                 ' back to the plain match colour.
-                Form1.rtBox1.SelectionStart = foundPositions(prev - 1).start
-                Form1.rtBox1.SelectionLength = foundPositions(prev - 1).length
+                Form1.rtBox1.SelectionStart = foundPositions(nextFound - 1).start
+                Form1.rtBox1.SelectionLength = foundPositions(nextFound - 1).length
                 Form1.rtBox1.SelectionBackColor = Form1.colGreenForMatch
             End If
-            Form1.rtBox1.SelectionStart = foundPositions(prev).start
-            Form1.rtBox1.SelectionLength = foundPositions(prev).length
+            Form1.rtBox1.SelectionStart = foundPositions(nextFound).start
+            Form1.rtBox1.SelectionLength = foundPositions(nextFound).length
             Form1.rtBox1.SelectionBackColor = Form1.colGreenForCurMatch
         Else
             lblMessage.Text = "末尾まで検索終了"

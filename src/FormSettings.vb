@@ -25,24 +25,24 @@ Public Class FormSettings
     End Sub
 
     Private Sub btnFont_Click(sender As Object, e As EventArgs) Handles btnFont.Click
-        Dim typeface As FontDialog = New FontDialog()
+        Dim fdialog As FontDialog = New FontDialog()
 
-        typeface.FontMustExist = True
+        fdialog.FontMustExist = True
         ' 垂直フォントは選択させない
-        typeface.AllowVerticalFonts = False
-        typeface.ShowColor = False
-        typeface.ShowEffects = False
+        fdialog.AllowVerticalFonts = False
+        fdialog.ShowColor = False
+        fdialog.ShowEffects = False
         ' 前回の結果のフォントを初期値に設定する
-        typeface.Font = New Font(m_FontName, m_FontSize)
+        fdialog.Font = New Font(m_FontName, m_FontSize)
         'ダイアログを表示する
-        Dim result As DialogResult = typeface.ShowDialog()
+        Dim result As DialogResult = fdialog.ShowDialog()
         ' Any result other than Cancel is taken as a new choice.
         If result <> System.Windows.Forms.DialogResult.Cancel Then
-            tboxFontSample.Font = typeface.Font
-            m_FontName = typeface.Font.Name
-            m_FontSize = typeface.Font.Size
+            tboxFontSample.Font = fdialog.Font
+            m_FontName = fdialog.Font.Name
+            m_FontSize = fdialog.Font.Size
         End If
-        typeface.Dispose()
+        fdialog.Dispose()
     End Sub
 
     Private Sub btnDefWordSplit_Click(sender As Object, e As EventArgs) Handles btnDefWordSplit.Click
