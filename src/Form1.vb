@@ -2140,7 +2140,7 @@ Public Class Form1
 
         If rtBox1.SelectionLength > 0 Then
             FormSearchText.cbSearchString.Text = rtBox1.SelectedText
-            FormSearchText.btnSerachDown.PerformClick
+            FormSearchText.btnSearchDown.PerformClick
         End If
     End Sub
 

@@ -30,7 +30,7 @@ Partial Class FormSearchText
         Me.ckUseRegex = New System.Windows.Forms.CheckBox()
         Me.lblMessage = New System.Windows.Forms.Label()
         Me.btnSearchUp = New System.Windows.Forms.Button()
-        Me.btnSerachDown = New System.Windows.Forms.Button()
+        Me.btnSearchDown = New System.Windows.Forms.Button()
         Me.Button2 = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
@@ -100,14 +100,14 @@ Partial Class FormSearchText
         Me.btnSearchUp.Text = "検索↑"
         Me.btnSearchUp.UseVisualStyleBackColor = True
         '
-        'btnSerachDown
+        'btnSearchDown
         '
-        Me.btnSerachDown.Location = New System.Drawing.Point(186, 130)
-        Me.btnSerachDown.Name = "btnSerachDown"
-        Me.btnSerachDown.Size = New System.Drawing.Size(85, 30)
-        Me.btnSerachDown.TabIndex = 5
-        Me.btnSerachDown.Text = "検索↓"
-        Me.btnSerachDown.UseVisualStyleBackColor = True
+        Me.btnSearchDown.Location = New System.Drawing.Point(186, 130)
+        Me.btnSearchDown.Name = "btnSearchDown"
+        Me.btnSearchDown.Size = New System.Drawing.Size(85, 30)
+        Me.btnSearchDown.TabIndex = 5
+        Me.btnSearchDown.Text = "検索↓"
+        Me.btnSearchDown.UseVisualStyleBackColor = True
         '
         'Button2
         '
@@ -124,7 +124,7 @@ Partial Class FormSearchText
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(368, 172)
         Me.Controls.Add(Me.Button2)
-        Me.Controls.Add(Me.btnSerachDown)
+        Me.Controls.Add(Me.btnSearchDown)
         Me.Controls.Add(Me.btnSearchUp)
         Me.Controls.Add(Me.lblMessage)
         Me.Controls.Add(Me.ckUseRegex)
@@ -149,6 +149,6 @@ Partial Class FormSearchText
     Friend WithEvents ckUseRegex As CheckBox
     Friend WithEvents lblMessage As Label
     Friend WithEvents btnSearchUp As Button
-    Friend WithEvents btnSerachDown As Button
+    Friend WithEvents btnSearchDown As Button
     Friend WithEvents Button2 As Button
 End Class

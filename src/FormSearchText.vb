@@ -98,7 +98,7 @@ Public Class FormSearchText
         Form1.rtBox1.ScrollToCaret()
     End Sub
 
-    Private Sub btnSerachDown_Click(sender As Object, e As EventArgs) Handles btnSerachDown.Click
+    Private Sub btnSearchDown_Click(sender As Object, e As EventArgs) Handles btnSearchDown.Click
         ' 検索語を取得
         Dim findStr = cbSearchString.Text
         If findStr = "" Then

@@ -17,18 +17,18 @@ Public Class ResultsTests
         WithResults(Sub(f)
                         f.btnTextSearch.PerformClick()
                         Dim s As FormSearchText = NorreTo.My.MyProject.Forms.FormSearchText
-                        s.btnSerachDown.PerformClick()
+                        s.btnSearchDown.PerformClick()
                         Assert.Equal("検索文字列が空です", s.lblMessage.Text)
                         s.cbSearchString.Text = "data set"
                         f.rtBox1.SelectionStart = 0
-                        s.btnSerachDown.PerformClick()
+                        s.btnSearchDown.PerformClick()
                         Assert.Equal("Found: 2", s.lblFoundNum.Text)
                         Assert.Equal("2 個中 1 個目", s.lblMessage.Text)
                         Dim first As Integer = f.rtBox1.SelectionStart
                         Assert.Equal("data set", f.rtBox1.Text.Substring(first, 8))
-                        s.btnSerachDown.PerformClick()
+                        s.btnSearchDown.PerformClick()
                         Assert.Equal("2 個中 2 個目", s.lblMessage.Text)
-                        s.btnSerachDown.PerformClick()
+                        s.btnSearchDown.PerformClick()
                         Assert.Equal("末尾まで検索終了", s.lblMessage.Text)
                         s.btnSearchUp.PerformClick()
                         Assert.Equal("2 個中 1 個目", s.lblMessage.Text)
@@ -45,14 +45,14 @@ Public Class ResultsTests
                         Dim s As FormSearchText = NorreTo.My.MyProject.Forms.FormSearchText
                         s.cbSearchString.Text = "Data Set"
                         s.ckCaseExact.Checked = True
-                        s.btnSerachDown.PerformClick()
+                        s.btnSearchDown.PerformClick()
                         Assert.Equal("Found: 1", s.lblFoundNum.Text)
                         s.cbSearchString.Text = "データ(セット|ベース)"
-                        s.btnSerachDown.PerformClick()
+                        s.btnSearchDown.PerformClick()
                         Assert.Equal("見つかりません", s.lblMessage.Text)
                         s.ckUseRegex.Checked = True
                         f.rtBox1.SelectionStart = 0
-                        s.btnSerachDown.PerformClick()
+                        s.btnSearchDown.PerformClick()
                         Assert.Equal("Found: 2", s.lblFoundNum.Text)
                         Assert.Equal("データセット", f.rtBox1.SelectedText)
                     End Sub)
