@@ -11,7 +11,7 @@ Public Class FormSelectDictionary
         Try
             ' GetFiles returns full paths. The combo gets only the bare names, and because it is
             ' sorted, its order need not match the order of the files.
-            dicSets = System.IO.Directory.GetFiles(Form1.strDicSetsPath, "*.dicset")
+            dicSets = System.IO.Directory.GetFiles(Form1.strDicSetsPath, "*" & Form1.ExtOfDicSet)
         Catch ex As Exception
             MsgBox("辞書セットファイルの一覧の読み込みでエラーが発生しました：" & vbNewLine &
                    ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation,
@@ -233,7 +233,7 @@ Public Class FormSelectDictionary
 
         ' The folder path is joined without a separator, so strDicSetsPath must end with one. With
         ' nothing selected, the name is empty and the existence check fails.
-        dsPath = Form1.strDicSetsPath & dsName & ".dicset"
+        dsPath = Form1.strDicSetsPath & dsName & Form1.ExtOfDicSet
 
         If File.Exists(dsPath) = False Then
             MsgBox("辞書セットファイル " & dsPath & " は存在しません。",
@@ -538,7 +538,7 @@ Public Class FormSelectDictionary
 
     Private Function saveDicSetToFile(dsName As String) As Boolean
         ' 辞書セットファイルを書き込む
-        Dim dsPath As String = Form1.strDicSetsPath & dsName & ".dicset"
+        Dim dsPath As String = Form1.strDicSetsPath & dsName & Form1.ExtOfDicSet
         Dim dsText As StreamWriter = Nothing
         Dim retCode As Boolean = False
 
